@@ -69,6 +69,7 @@ Public Class UC_ObjectProperties
             End If
             If pAcadDoc IsNot Nothing AndAlso Not pAcadDocHandlerInitialized Then
                 AddHandler pAcadDoc.ImpliedSelectionChanged, AddressOf selectionChanged
+                pAcadDocHandlerInitialized = True
             End If
         End Set
     End Property
