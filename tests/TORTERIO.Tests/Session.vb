@@ -1,6 +1,7 @@
 Imports System.IO
 Imports System.Reflection
 Imports Bricscad.ApplicationServices
+Imports Teigha.Geometry
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
@@ -34,9 +35,18 @@ Public MustInherit Class Session
     ObjectPropertiesLoad.ObjectPropertiesCommands.ObjectPropertiesUnLoad()
     GetType(ObjectPropertiesLoad).GetProperty("pObjectPropertiesPaletteSet", Flags).SetValue(Nothing, Nothing)
     GetType(ObjectPropertiesLoad).GetField("isRegistered", Flags).SetValue(Nothing, True)
+    GetType(ObjectPropertiesLoad).GetField("pObjectPropertiesMainUI", Flags).SetValue(Nothing, Nothing)
     ObjectPropertiesLoad.isInitializedUC = False
     Console.SetIn(New StringReader(""))
     Console.SetOut(pConsoleOut)
+  End Sub
+
+  ''' <summary>What Initialize does behind the licence check: the panel, the document handlers, then the Load command.</summary>
+  Protected Shared Sub Open()
+    TORTERIOAcadConn.TORTERIOAcConn.AcConnect()
+    ObjectPropertiesLoad.ObjectPropertiesInitialize.InitializeValues_UserInterface()
+    GetType(ObjectPropertiesLoad.ObjectPropertiesInitialize).GetMethod("InitializeValues_createDocColl_Eventhandlers", Flags).Invoke(Nothing, Nothing)
+    ObjectPropertiesLoad.ObjectPropertiesCommands.ObjectPropertiesLoad()
   End Sub
 
   Protected ReadOnly Property Palette As Bricscad.Windows.PaletteSet
@@ -48,6 +58,60 @@ Public MustInherit Class Session
   Protected ReadOnly Property Panel As UC_ObjectProperties
     Get
       Return CType(GetType(ObjectPropertiesLoad).GetField("pObjectPropertiesMainUI", Flags).GetValue(Nothing), UC_ObjectProperties)
+    End Get
+  End Property
+
+  Protected Shared Function PipesModule() As OPModules.OPModuleItem
+    Dim Combo As New ComboBox()
+    OPModules.fillComboBox(Combo)
+    Return CType(CType(Combo.Items(0), DictionaryEntry).Value, OPModules.OPModuleItem)
+  End Function
+
+  Protected Function DrawLine(Optional Layer As String = "0", Optional X As Double = 0.0) As ObjectId
+    Using AcTrans As Transaction = Doc.Database.TransactionManager.StartTransaction()
+      Dim AcLine As New Line(New Point3d(X, 0, 0), New Point3d(X + 10, 5, 0)) With {.Layer = Layer}
+      Dim ID As ObjectId = CType(AcTrans.GetObject(Doc.Database.CurrentSpaceId, Teigha.DatabaseServices.OpenMode.ForWrite), BlockTableRecord).AppendEntity(AcLine)
+      AcTrans.Commit()
+      Return ID
+    End Using
+  End Function
+
+  ''' <summary>A line carrying a pipe dataset of the module stand-in.</summary>
+  Protected Function DrawPipe(Nr As String, Material As String, Optional Diameter As Double = 100.0, Optional X As Double = 0.0) As ObjectId
+    Dim ID As ObjectId = DrawLine("0", X)
+    Dim Pipe As Object = PipesModule().getNewInstance()
+    Pipe.Nr = Nr
+    Pipe.Material = Material
+    Pipe.Diameter = Diameter
+    Using AcTrans As Transaction = Doc.Database.TransactionManager.StartTransaction()
+      Assert.True(Pipe.saveDataToObjectNew(Doc, AcTrans, ID))
+      AcTrans.Commit()
+    End Using
+    Return ID
+  End Function
+
+  Protected Shared Function PipeOf(ID As ObjectId) As Object
+    Using AcTrans As Transaction = ID.Database.TransactionManager.StartTransaction()
+      Return ObjectPropertiesBase.getDataFromObject(ID, AcTrans, PipesModule())
+    End Using
+  End Function
+
+  Protected Shared Sub Click(Ctrl As Control)
+    GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Ctrl, {EventArgs.Empty})
+  End Sub
+
+  ''' <summary>The user's answers to the next prompts, one line each.</summary>
+  Protected Shared Sub Answer(ParamArray Lines As String())
+    Console.SetIn(New StringReader(String.Join(vbLf, Lines) & vbLf))
+  End Sub
+
+  Protected Shared Function Handle(ID As ObjectId) As String
+    Return Hex(ID.Handle.Value)
+  End Function
+
+  Protected ReadOnly Property GridRows As List(Of DataGridViewRow)
+    Get
+      Return Panel.DGV_SelectedObjects.Rows.Cast(Of DataGridViewRow)().Where(Function(r) r.Visible).ToList()
     End Get
   End Property
 End Class
