@@ -243,6 +243,8 @@ Public Class UC_ObjectProperties
             If OPObj IsNot Nothing Then
                 'Hier sollen alle Knoten aufgelistet werden, 
                 '  aus der Liste bereits internen aber hide einklappen
+                ' Mono's PropertyGrid.Refresh sets the objects again and so raises this event again.
+                RemoveHandler PG_OPitem.SelectedObjectsChanged, AddressOf PG_OPitem_SelectedObjectsChanged
                 Try
                     ' The grid is refreshed first so its item tree exists before collapsing. Then
                     ' the root is found by walking up from the selected item.
@@ -269,6 +271,7 @@ Public Class UC_ObjectProperties
                     ' Any failure here, for example no selected grid item, only skips the
                     ' expansion. The grid sync below still runs.
                     PG_OPitem.ResumeLayout()
+                    AddHandler PG_OPitem.SelectedObjectsChanged, AddressOf PG_OPitem_SelectedObjectsChanged
                 End Try
             End If
         End If

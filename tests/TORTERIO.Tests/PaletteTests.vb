@@ -82,8 +82,7 @@ Public Class PaletteTests
 
   <Fact>
   Public Sub ChoosingATypePutsItsFunctionsOnTheButtonsItsLabelSettingsAndItsObjectsInTheGrid()
-    TORTERIO.My.MySettings.Default.TORTERIOAcadAppsPath = AppDomain.CurrentDomain.BaseDirectory
-    OPModules.Initialize(TORTERIOTools.TORTERIOMessaging.MsgTypes.Message)
+    InstallValves()
     DrawPipe("1", "Steel")
     Load()
     Dim Valves As Integer = Panel.COMB_OPtype.Items.Cast(Of DictionaryEntry)().ToList().FindIndex(Function(e) CStr(e.Key) = "Valves")
@@ -140,7 +139,7 @@ Public Class PaletteTests
     DrawPipe("1", "Steel")
     Dim Old As ObjectId = DrawLine()
     Using AcTrans As Transaction = Doc.Database.TransactionManager.StartTransaction()
-      AcTrans.GetObject(Old, Teigha.DatabaseServices.OpenMode.ForWrite).XData = New ResultBuffer(New TypedValue(1001, PipesModule().OPModule_EEDAppName), New TypedValue(1000, "Nr"), New TypedValue(1000, "7"))
+      AcTrans.GetObject(Old, Teigha.DatabaseServices.OpenMode.ForWrite).XData = New ResultBuffer(New TypedValue(1001, ModuleItem().OPModule_EEDAppName), New TypedValue(1000, "Nr"), New TypedValue(1000, "7"))
       AcTrans.Commit()
     End Using
 

@@ -61,10 +61,25 @@ Public MustInherit Class Session
     End Get
   End Property
 
-  Protected Shared Function PipesModule() As OPModules.OPModuleItem
+  Protected Shared Function ModuleItem(Optional DisplayName As String = "Pipes") As OPModules.OPModuleItem
     Dim Combo As New ComboBox()
     OPModules.fillComboBox(Combo)
-    Return CType(CType(Combo.Items(0), DictionaryEntry).Value, OPModules.OPModuleItem)
+    Return Combo.Items.Cast(Of DictionaryEntry)().Where(Function(e) CStr(e.Key) = DisplayName).Select(Function(e) CType(e.Value, OPModules.OPModuleItem)).First()
+  End Function
+
+  ''' <summary>Installs the second module type too, found in the tests' own folder.</summary>
+  Protected Shared Sub InstallValves()
+    TORTERIO.My.MySettings.Default.TORTERIOAcadAppsPath = AppDomain.CurrentDomain.BaseDirectory
+    OPModules.Initialize(TORTERIOTools.TORTERIOMessaging.MsgTypes.Message)
+  End Sub
+
+  Protected Function AddLayer(Name As String) As LayerTableRecord
+    Using AcTrans As Transaction = Doc.Database.TransactionManager.StartTransaction()
+      Dim Layer As New LayerTableRecord With {.Name = Name}
+      CType(AcTrans.GetObject(Doc.Database.LayerTableId, Teigha.DatabaseServices.OpenMode.ForWrite), LayerTable).Add(Layer)
+      AcTrans.Commit()
+      Return Layer
+    End Using
   End Function
 
   Protected Function DrawLine(Optional Layer As String = "0", Optional X As Double = 0.0) As ObjectId
@@ -79,22 +94,36 @@ Public MustInherit Class Session
   ''' <summary>A line carrying a pipe dataset of the module stand-in.</summary>
   Protected Function DrawPipe(Nr As String, Material As String, Optional Diameter As Double = 100.0, Optional X As Double = 0.0) As ObjectId
     Dim ID As ObjectId = DrawLine("0", X)
-    Dim Pipe As Object = PipesModule().getNewInstance()
+    Dim Pipe As Object = ModuleItem().getNewInstance()
     Pipe.Nr = Nr
     Pipe.Material = Material
     Pipe.Diameter = Diameter
-    Using AcTrans As Transaction = Doc.Database.TransactionManager.StartTransaction()
-      Assert.True(Pipe.saveDataToObjectNew(Doc, AcTrans, ID))
-      AcTrans.Commit()
-    End Using
+    SaveData(Pipe, ID)
     Return ID
   End Function
 
-  Protected Shared Function PipeOf(ID As ObjectId) As Object
+  Protected Sub SaveData(Data As ObjectPropertiesBase, ID As ObjectId)
+    Using AcTrans As Transaction = Doc.Database.TransactionManager.StartTransaction()
+      Assert.True(Data.saveDataToObjectNew(Doc, AcTrans, ID))
+      AcTrans.Commit()
+    End Using
+  End Sub
+
+  Protected Shared Function PipeOf(ID As ObjectId, Optional DisplayName As String = "Pipes") As Object
     Using AcTrans As Transaction = ID.Database.TransactionManager.StartTransaction()
-      Return ObjectPropertiesBase.getDataFromObject(ID, AcTrans, PipesModule())
+      Return ObjectPropertiesBase.getDataFromObject(ID, AcTrans, ModuleItem(DisplayName))
     End Using
   End Function
+
+  ''' <summary>A value typed into the property grid: the grid sets it on every shown dataset and reports the change.</summary>
+  Protected Sub EditInPropertyGrid(Label As String, Value As Object)
+    Dim Root As GridItem = Panel.PG_OPitem.SelectedGridItem
+    While Root.Parent IsNot Nothing
+      Root = Root.Parent
+    End While
+    Dim Item As GridItem = Root.GridItems.Cast(Of GridItem)().SelectMany(Function(c) c.GridItems.Cast(Of GridItem)()).First(Function(i) i.Label = Label)
+    Assert.True(CBool(Item.GetType().GetMethod("SetValue").Invoke(Item, {Value, Nothing})))
+  End Sub
 
   Protected Shared Sub Click(Ctrl As Control)
     GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Ctrl, {EventArgs.Empty})
