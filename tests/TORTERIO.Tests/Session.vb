@@ -73,6 +73,19 @@ Public MustInherit Class Session
     OPModules.Initialize(TORTERIOTools.TORTERIOMessaging.MsgTypes.Message)
   End Sub
 
+  ''' <summary>A block definition holding an attribute definition for each tag, at (0, i).</summary>
+  Protected Function DefineBlock(Name As String, ParamArray Tags As String()) As ObjectId
+    Using AcTrans As Transaction = Doc.Database.TransactionManager.StartTransaction()
+      Dim Block As New BlockTableRecord With {.Name = Name}
+      Dim ID As ObjectId = CType(AcTrans.GetObject(Doc.Database.BlockTableId, Teigha.DatabaseServices.OpenMode.ForWrite), BlockTable).Add(Block)
+      For i As Integer = 0 To Tags.Length - 1
+        Block.AppendEntity(New AttributeDefinition(New Point3d(0, i, 0), "?", Tags(i), Tags(i), ObjectId.Null))
+      Next
+      AcTrans.Commit()
+      Return ID
+    End Using
+  End Function
+
   Protected Function AddLayer(Name As String) As LayerTableRecord
     Using AcTrans As Transaction = Doc.Database.TransactionManager.StartTransaction()
       Dim Layer As New LayerTableRecord With {.Name = Name}
