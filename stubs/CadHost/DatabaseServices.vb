@@ -174,7 +174,7 @@ Namespace Teigha.DatabaseServices
     End Function
 
     Friend Function OwnedBy(owner As DBObject) As IEnumerable(Of DBObject)
-      Return Objects.Where(Function(o) o.OwnerId.Obj Is owner)
+      Return Objects.Where(Function(o) o.OwnerId.Obj Is owner).ToList()
     End Function
 
     Friend Function GetByHandle(handle As Long) As DBObject

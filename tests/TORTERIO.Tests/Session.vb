@@ -27,6 +27,7 @@ Public MustInherit Class Session
     TORTERIO.My.MySettings.Default.TORTERIOAcadAppsPath = ModuleFolder
     TORTERIO.My.MySettings.Default.PaletteDocSide = 0
     OPModules.QPTypeLastSelectedIndex = 0
+    CType(GetType(OPModules).GetField("pModules", Flags).GetValue(Nothing), IList).Clear()
     OPModules.Initialize(TORTERIOTools.TORTERIOMessaging.MsgTypes.All)
   End Sub
 

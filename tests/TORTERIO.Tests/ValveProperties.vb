@@ -1,8 +1,8 @@
 Imports System.ComponentModel
 
 ''' <summary>
-''' A second installed module type, found in the tests' own folder: valves, with more user-defined
-''' functions than the panel has buttons.
+''' A second installed module type, found in the tests' own folder: valves, with two label blocks
+''' and more user-defined functions than the panel has buttons.
 ''' </summary>
 Public Class ValveProperties
   Inherits ObjectPropertiesBase
@@ -16,6 +16,12 @@ Public Class ValveProperties
   Protected Overrides ReadOnly Property OPModuleDisplayName As String
     Get
       Return "Valves"
+    End Get
+  End Property
+
+  Protected Overrides ReadOnly Property OPModuleLabelBlockNames As List(Of String)
+    Get
+      Return New List(Of String) From {"VALVE_A", "VALVE_B"}
     End Get
   End Property
 
