@@ -60,13 +60,7 @@ Public Class OPCADTools
 
     Dim LayerName As String = OPModule.OPModule_LabelBlockLayer.Trim()
     If LayerName = "" Then LayerName = CType(AcTrans.GetObject(AcDB.Clayer, OpenMode.ForRead), LayerTableRecord).Name
-    Dim Layers As LayerTable = CType(AcTrans.GetObject(AcDB.LayerTableId, OpenMode.ForRead), LayerTable)
-    If Not Layers.Has(LayerName) Then
-      Layers.UpgradeOpen()
-      Dim Layer As New LayerTableRecord With {.Name = LayerName}
-      Layers.Add(Layer)
-      AcTrans.AddNewlyCreatedDBObject(Layer, True)
-    End If
+    TORTERIOAcTools.addMissingRecords(AcTrans, AcDB.LayerTableId, Function() New LayerTableRecord(), LayerName)
 
     Dim Scale As Double = If(OPModule.OPModule_LabelBlockScaleFactor > 0.0, OPModule.OPModule_LabelBlockScaleFactor, 1.0)
     Dim Rotation As Double = OPModule.OPModule_LabelBlockRot90 * Math.PI / 180.0

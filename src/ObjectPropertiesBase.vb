@@ -236,15 +236,7 @@ Public MustInherit Class ObjectPropertiesBase
   End Function
 
   Private Shared Sub RegisterApps(AcDB As Database, AcTrans As Transaction, ParamArray AppNames As String())
-    Dim RegApps As RegAppTable = CType(AcTrans.GetObject(AcDB.RegAppTableId, OpenMode.ForRead), RegAppTable)
-    For Each AppName As String In AppNames
-      If Not RegApps.Has(AppName) Then
-        RegApps.UpgradeOpen()
-        Dim RegApp As New RegAppTableRecord With {.Name = AppName}
-        RegApps.Add(RegApp)
-        AcTrans.AddNewlyCreatedDBObject(RegApp, True)
-      End If
-    Next
+    TORTERIOAcadConn.TORTERIOAcTools.addMissingRecords(AcTrans, AcDB.RegAppTableId, Function() New RegAppTableRecord(), AppNames)
   End Sub
 #End Region
 End Class

@@ -36,6 +36,20 @@ Namespace TORTERIOAcadConn
       Return If(result.Status = PromptStatus.OK, result.Value, Nothing)
     End Function
 
+    ''' <summary>Adds to the symbol table a record, made by NewRecord, for each of the names it lacks.</summary>
+    Friend Shared Sub addMissingRecords(AcTrans As Transaction, TableID As ObjectId, NewRecord As Func(Of SymbolTableRecord), ParamArray Names As String())
+      Dim Table As SymbolTable = CType(AcTrans.GetObject(TableID, OpenMode.ForRead), SymbolTable)
+      For Each Name As String In Names
+        If Not Table.Has(Name) Then
+          Table.UpgradeOpen()
+          Dim Record As SymbolTableRecord = NewRecord()
+          Record.Name = Name
+          Table.Add(Record)
+          AcTrans.AddNewlyCreatedDBObject(Record, True)
+        End If
+      Next
+    End Sub
+
     ''' <summary>True with the entity's extents; False when it has none.</summary>
     Public Shared Function getObjectExtents(AcEntity As Entity, ByRef PtMin As Teigha.Geometry.Point3d,
                                             ByRef PtMax As Teigha.Geometry.Point3d) As Boolean
