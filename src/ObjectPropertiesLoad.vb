@@ -227,7 +227,7 @@ Public Class ObjectPropertiesLoad
 
     End Sub ' InitializeValues_UserInterface
 
-    Private Shared Function InitializeValues_createDocColl_Eventhandlers() As Boolean
+    Friend Shared Function InitializeValues_createDocColl_Eventhandlers() As Boolean
       ' Returns True whether the handlers were already attached or have just been attached.
       Dim waseingetragen As Boolean = (pDocCollObj IsNot Nothing)
       If pDocCollObj Is Nothing Then
@@ -288,15 +288,20 @@ Public Class ObjectPropertiesLoad
       ' Hier schon die Events entfernen die Nachrichten senden
       removeDocColl_Eventhandlers()
 
-      ' Skipped when the palette was already disposed by an earlier finalize.
+      ' The quit handler goes with the palette; the next load command adds it again.
+      RemoveHandler Bricscad.ApplicationServices.Application.BeginQuit, AddressOf ObjectPropertiesInitialize.BeginQuit
+      ' Skipped when the palette was already disposed by an earlier finalize. Both references are
+      ' cleared, so the next load command builds a new palette and control.
       If pObjectPropertiesPaletteSet IsNot Nothing AndAlso Not pObjectPropertiesPaletteSet.IsDisposed Then
         pObjectPropertiesPaletteSet.Close()
         pObjectPropertiesPaletteSet.Dispose()
       End If
+      pObjectPropertiesPaletteSet = Nothing
       If pObjectPropertiesMainUI IsNot Nothing AndAlso Not pObjectPropertiesMainUI.IsDisposed Then
         pObjectPropertiesMainUI.myFinalize()
-        pObjectPropertiesMainUI = Nothing
       End If
+      pObjectPropertiesMainUI = Nothing
+      isInitializedUC = False
       ' The connection is dropped last, after the palette and the control are released.
       TORTERIOAcadConn.TORTERIOAcConn.AcDisConnect()
       On Error GoTo 0
@@ -322,7 +327,12 @@ Public Class ObjectPropertiesLoad
       msgID = TORTERIOTools.TORTERIOMessaging.MessagesLastID(TORTERIOTools.TORTERIOMessaging.MsgTypes.All)
 
       If isRegistered Then
-        If pObjectPropertiesPaletteSet Is Nothing Then ObjectPropertiesInitialize.InitializeValues_UserInterface()
+        If pObjectPropertiesPaletteSet Is Nothing Then
+          ' After an unload, the connection, the palette and its document handlers are built again.
+          TORTERIOAcadConn.TORTERIOAcConn.AcConnect()
+          ObjectPropertiesInitialize.InitializeValues_UserInterface()
+          ObjectPropertiesInitialize.InitializeValues_createDocColl_Eventhandlers()
+        End If
         If Not pObjectPropertiesPaletteSet Is Nothing AndAlso Not pObjectPropertiesPaletteSet.IsDisposed Then
           Try
             pObjectPropertiesPaletteSet.Activate(0)
@@ -351,6 +361,7 @@ Public Class ObjectPropertiesLoad
             ' Set only after the dock is restored, so the restore itself is not saved back.
             isInitializedUC = True
             ' Unloads the palette, and so saves the settings, when the application begins to quit.
+            RemoveHandler Bricscad.ApplicationServices.Application.BeginQuit, AddressOf ObjectPropertiesInitialize.BeginQuit
             AddHandler Bricscad.ApplicationServices.Application.BeginQuit, AddressOf ObjectPropertiesInitialize.BeginQuit
           Catch ex As System.Exception
             TORTERIOTools.TORTERIOMessaging.MessageAdd("UserInterface could not be activated", "TORTERIO.Hmap.HMapLoad.HMapCommands.HMapLoad", ex, TORTERIOTools.TORTERIOMessaging.MsgTypes.All, False, Nothing)

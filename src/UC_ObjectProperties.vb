@@ -919,6 +919,7 @@ Public Class UC_ObjectProperties
                 Debug.Print("3: " & (DTEnd - DTt2).Milliseconds)
 
             Catch ex As Exception
+                TORTERIOMessaging.MessageAdd("Error reading object data", "UC_ObjectProperties.DGVFill", ex)
             Finally
                 ' The transaction is only read from and is disposed without Commit. An exception
                 ' leaves the grid cleared, because DGVClear ran at the start.
@@ -1004,7 +1005,13 @@ Public Class UC_ObjectProperties
         If FilterPattern.EndsWith("AND") Then FilterPattern = Strings.Left(FilterPattern, FilterPattern.Length - 3)
 
         Dim mydataTable As System.Data.DataTable = DGV_SelectedObjects.DataSource
-        mydataTable.DefaultView.RowFilter = FilterPattern
+        Try
+            mydataTable.DefaultView.RowFilter = FilterPattern
+        Catch ex As Exception
+            ' A value that cannot be compared with the column's type, such as text in a numeric
+            ' column, is reported like any other filter error.
+            TORTERIOMessaging.MessageAdd("Error in Filterdefinition: " & ex.Message, "TORTERIO.UC_ObjectProperties.DGVUpdateFilter", ex, MsgType)
+        End Try
         DGVSelectedObjectsUpdate()
 
         If myMsgsIDLastStart < TORTERIOMessaging.MessagesLastID Then

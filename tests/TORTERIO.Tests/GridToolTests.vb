@@ -41,6 +41,8 @@ Public Class GridToolTests
     TypeInFilter("Nr", "")
     TypeInFilter("Diameter", "50")
     Assert.Equal({"100", "201", "1000", "99"}, Nrs)
+    TypeInFilter("Diameter", "abc")
+    Assert.Contains("Error in Filterdefinition", Output.ToString())
   End Sub
 
   <Fact>

@@ -52,13 +52,22 @@ Public Class PaletteTests
     TORTERIO.My.MySettings.Default.Reload()
     Assert.Equal("saved by unload", TORTERIO.My.MySettings.Default.TORTERIOAcadAppsPath)
     Doc.Editor.SetImpliedSelection({ID})
+
+    Load()
+    Assert.DoesNotContain("UserInterface not initialized", Output.ToString())
+    Assert.True(Palette.Visible)
+    Assert.Single(GridRows)
+    Doc.Editor.SetImpliedSelection({})
+    Doc.Editor.SetImpliedSelection({ID})
+    Assert.Equal("1", CStr(CType(Panel.PG_OPitem.SelectedObject, Object).Nr))
   End Sub
 
   <Fact>
   Public Sub QuittingTheHostUnloadsThePlugIn()
     Load()
+    Dim OpenPalette As PaletteSet = Palette
     Application.Quit()
-    Assert.True(Palette.IsDisposed)
+    Assert.True(OpenPalette.IsDisposed)
   End Sub
 
   <Fact>

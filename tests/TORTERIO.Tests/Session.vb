@@ -34,10 +34,7 @@ Public MustInherit Class Session
   ''' <summary>Unloads the plug-in; its shared state returns to that of a new session.</summary>
   Public Sub Dispose() Implements IDisposable.Dispose
     ObjectPropertiesLoad.ObjectPropertiesCommands.ObjectPropertiesUnLoad()
-    GetType(ObjectPropertiesLoad).GetProperty("pObjectPropertiesPaletteSet", Flags).SetValue(Nothing, Nothing)
     GetType(ObjectPropertiesLoad).GetField("isRegistered", Flags).SetValue(Nothing, True)
-    GetType(ObjectPropertiesLoad).GetField("pObjectPropertiesMainUI", Flags).SetValue(Nothing, Nothing)
-    ObjectPropertiesLoad.isInitializedUC = False
     Console.SetIn(New StringReader(""))
     Console.SetOut(pConsoleOut)
   End Sub
@@ -46,7 +43,7 @@ Public MustInherit Class Session
   Protected Shared Sub Open()
     TORTERIOAcadConn.TORTERIOAcConn.AcConnect()
     ObjectPropertiesLoad.ObjectPropertiesInitialize.InitializeValues_UserInterface()
-    GetType(ObjectPropertiesLoad.ObjectPropertiesInitialize).GetMethod("InitializeValues_createDocColl_Eventhandlers", Flags).Invoke(Nothing, Nothing)
+    ObjectPropertiesLoad.ObjectPropertiesInitialize.InitializeValues_createDocColl_Eventhandlers()
     ObjectPropertiesLoad.ObjectPropertiesCommands.ObjectPropertiesLoad()
   End Sub
 

@@ -5,6 +5,7 @@ Public Class StartTests
   Public Sub LicenceRefusedAtStartReleasesThePaletteAndTheLoadCommandRefusesToo()
     ObjectPropertiesLoad.ObjectPropertiesCommands.ObjectPropertiesLoad()
     Dim OpenPalette As Bricscad.Windows.PaletteSet = Palette
+    Dim OpenPanel As UC_ObjectProperties = Panel
     Assert.True(OpenPalette.Visible)
 
     Dim ex As Exception = Assert.Throws(Of Exception)(Sub() Call New ObjectPropertiesLoad.ObjectPropertiesInitialize().Initialize())
@@ -12,7 +13,7 @@ Public Class StartTests
     Assert.Equal("Error during activation of module TORTERIO_ObjectProperties", ex.Message)
     Assert.Contains("Error activating the license for TORTERIO_ObjectProperties.", Output.ToString())
     Assert.True(OpenPalette.IsDisposed)
-    Assert.True(Panel.IsDisposed)
+    Assert.True(OpenPanel.IsDisposed)
 
     Dim Before As Integer = Output.ToString().Length
     ObjectPropertiesLoad.ObjectPropertiesCommands.ObjectPropertiesLoad()
