@@ -6,7 +6,7 @@ Imports TORTERIO.TORTERIOTools
 ''' </summary>
 Public Class OPModules
   ''' <summary>Kept by the type list's handler; fillComboBox chooses it again.</summary>
-  Public Shared QPTypeLastSelectedIndex As Integer = 0
+  Public Shared OPTypeLastSelectedIndex As Integer = 0
 
   Private Shared ReadOnly pModules As New List(Of OPModuleItem)
 
@@ -40,7 +40,7 @@ Public Class OPModules
 
   ''' <summary>One DictionaryEntry(display name, OPModuleItem) a module, shown by its display name.</summary>
   Public Shared Sub fillComboBox(ByRef Combo As ComboBox)
-    Dim LastSelectedIndex As Integer = QPTypeLastSelectedIndex
+    Dim LastSelectedIndex As Integer = OPTypeLastSelectedIndex
     Combo.Items.Clear()
     Combo.DisplayMember = "Key"
     For Each OPModule As OPModuleItem In pModules

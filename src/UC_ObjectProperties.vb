@@ -563,7 +563,7 @@ Public Class UC_ObjectProperties
             DGVFill(False)
         End If
 
-        OPModules.QPTypeLastSelectedIndex = COMB_OPtype.SelectedIndex
+        OPModules.OPTypeLastSelectedIndex = COMB_OPtype.SelectedIndex
 
         If myMsgsIDLastStart < TORTERIOMessaging.MessagesLastID Then TORTERIOMessaging.MessagesShow(myMsgsIDLastStart)
     End Sub

@@ -26,7 +26,7 @@ Public MustInherit Class Session
     Doc = Application.DocumentManager.Add("Drawing1.dwg")
     TORTERIO.My.MySettings.Default.TORTERIOAcadAppsPath = ModuleFolder
     TORTERIO.My.MySettings.Default.PaletteDocSide = 0
-    OPModules.QPTypeLastSelectedIndex = 0
+    OPModules.OPTypeLastSelectedIndex = 0
     CType(GetType(OPModules).GetField("pModules", Flags).GetValue(Nothing), IList).Clear()
     OPModules.Initialize(TORTERIOTools.TORTERIOMessaging.MsgTypes.All)
   End Sub
