@@ -735,7 +735,7 @@ Public Class UC_ObjectProperties
     ''' Handles LostFocus, so the scale factor is stored when the box is left, not on every
     ''' keystroke.
     ''' </summary>
-    Private Sub TXT_OPLabelScalefactor_TextChanged(sender As Object, e As EventArgs) Handles TXT_OPLabelScalefactor.LostFocus
+    Private Sub TXT_OPLabelScalefactor_LostFocus(sender As Object, e As EventArgs) Handles TXT_OPLabelScalefactor.LostFocus
         If COMB_OPLabelBlockName.SelectedItem IsNot Nothing Then
             Dim OPTypeCurrent As OPModules.OPModuleItem = TryCast(CType(COMB_OPtype.SelectedItem, DictionaryEntry).Value, OPModules.OPModuleItem)
             If OPTypeCurrent IsNot Nothing Then
@@ -1082,8 +1082,8 @@ Public Class UC_ObjectProperties
         ' Browsable attribute is treated as not browsable.
         Dim diesesAttribut As Object() = PropDef.GetCustomAttributes(GetType(System.ComponentModel.BrowsableAttribute), False)
         If diesesAttribut IsNot Nothing AndAlso diesesAttribut.GetLength(0) > 0 Then
-            Dim ProOrdnung As System.ComponentModel.BrowsableAttribute = diesesAttribut(0)
-            foundBrowsable = ProOrdnung.Browsable
+            Dim BrowsableAttr As System.ComponentModel.BrowsableAttribute = diesesAttribut(0)
+            foundBrowsable = BrowsableAttr.Browsable
         End If
 
         Return foundBrowsable
