@@ -851,12 +851,10 @@ Public Class UC_ObjectProperties
                     ' Objects that failed to load become the implied selection so the user can
                     ' find them. This happens only when at least one row was loaded.
                     If ObjsFailed.Count > 0 Then
-                        If ObjsFailed.Count > 0 Then
-                            Dim IDsFailed(ObjsFailed.Count - 1) As Teigha.DatabaseServices.ObjectId
-                            ObjsFailed.CopyTo(IDsFailed, 0)
-                            If AcadDoc IsNot Nothing Then AcadDoc.Editor.SetImpliedSelection(IDsFailed)
-                            TORTERIOAcConn.AcSendMessage("TORTERIO_ObjectProperties: " & ObjsFailed.Count.ToString & " have structure errors", True)
-                        End If
+                        Dim IDsFailed(ObjsFailed.Count - 1) As Teigha.DatabaseServices.ObjectId
+                        ObjsFailed.CopyTo(IDsFailed, 0)
+                        If AcadDoc IsNot Nothing Then AcadDoc.Editor.SetImpliedSelection(IDsFailed)
+                        TORTERIOAcConn.AcSendMessage("TORTERIO_ObjectProperties: " & ObjsFailed.Count.ToString & " have structure errors", True)
                     End If
                 End If
                 If ObjsFailed IsNot Nothing Then ObjsFailed = Nothing
